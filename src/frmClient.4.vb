@@ -10,7 +10,6 @@ Partial Public Class frmClient
         AboutBox1.ShowDialog()
     End Sub
     Private 设置文件名$
-    Private 参数文件路径$
     Private Sub 打开ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 打开ToolStripMenuItem.Click
         打开文件("11")
     End Sub
@@ -48,6 +47,7 @@ Partial Public Class frmClient
         Dim ff As Boolean = Dir(MD, vbReadOnly + vbSystem + vbHidden) <> "" And MD <> ""
         If ff Then
             FileOpen(1, MD, OpenMode.Input)
+            不取消 = True
             Do While Not EOF(1)
                 DATA = LineInput(1)
                 If DATA <> "" Then
@@ -81,6 +81,7 @@ Partial Public Class frmClient
                     End If
                 End If
             Loop
+            不取消 = False
             ReDim SS(0)
             SS(0) = 1
             ' Closes file number 1, the number opened above.

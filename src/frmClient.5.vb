@@ -333,6 +333,33 @@ Partial Public Class frmClient
 
 
     ''' <summary>
+    ''' The module count sets how many slot nodes TreeView1.Nodes(1) holds: nodes past the count go,
+    ''' missing ones are added as "#n 未设置模块".
+    ''' </summary>
+    Private Sub ComboBox3_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox3.SelectedIndexChanged
+        Dim TMX As Byte
+        For TMX = TreeView1.Nodes(1).Nodes.Count To ComboBox3.Text - 1
+            TreeView1.Nodes(1).Nodes.Add("#" & TMX & " 未设置模块")
+        Next
+        Do While TreeView1.Nodes(1).Nodes.Count > ComboBox3.Text
+            TreeView1.Nodes(1).Nodes.RemoveAt(TreeView1.Nodes(1).Nodes.Count - 1)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' A bus speed picked by the user gives every slot the default timeout of that speed. While
+    ''' 提取文件 reads a file 不取消 is set, so the timeouts of its C lines stay.
+    ''' </summary>
+    Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
+        Dim TMX As Byte
+        If 不取消 = False Then
+            For TMX = 0 To 15
+                通讯超时时间(TMX) = 通讯超时时间生成()
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
     ''' This maps the baud rate in ComboBox2 to a timeout in ms, with slower rates getting longer
     ''' timeouts, for example 250Kbs gives 10. Text matching no branch, including empty text,
     ''' returns 0, the Integer default.

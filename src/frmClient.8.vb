@@ -447,11 +447,11 @@ Partial Public Class frmClient
                 X = 100
             End If
             ' The header holds the module count, speed code, and total input and output offsets,
-            ' followed by 30 zero bytes. The count comes from ComboBox3, so skipped modules are
-            ' still counted.
+            ' followed by 28 zero bytes, 32 bytes like each row. The count comes from ComboBox3, so
+            ' skipped modules are still counted.
             StrA = DATALEN(Hex(ComboBox3.Text), 2) & DATALEN(Hex(X), 2) '模块数量
             StrA = StrA & DATALEN(Hex(CH_add), 2) & DATALEN(Hex(yx_add), 2) '输入输出点数
-            For I = 2 To 31
+            For I = 4 To 31
                 StrA = StrA & "00"
             Next I
             ' All 16 rows are sent row by row at 32 bytes each, with unused rows as zeros. The
