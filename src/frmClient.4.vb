@@ -47,7 +47,7 @@ Partial Public Class frmClient
         Dim ff As Boolean = Dir(MD, vbReadOnly + vbSystem + vbHidden) <> "" And MD <> ""
         If ff Then
             FileOpen(1, MD, OpenMode.Input)
-            不取消 = True
+            文件提取中 = True
             Do While Not EOF(1)
                 DATA = LineInput(1)
                 If DATA <> "" Then
@@ -81,7 +81,7 @@ Partial Public Class frmClient
                     End If
                 End If
             Loop
-            不取消 = False
+            文件提取中 = False
             ReDim SS(0)
             SS(0) = 1
             ' Closes file number 1, the number opened above.

@@ -346,13 +346,14 @@ Partial Public Class frmClient
         Loop
     End Sub
 
+    Dim 文件提取中 As Boolean = False
     ''' <summary>
     ''' A bus speed picked by the user gives every slot the default timeout of that speed. While
-    ''' 提取文件 reads a file 不取消 is set, so the timeouts of its C lines stay.
+    ''' 提取文件 reads a file 文件提取中 is set, so the timeouts of its C lines stay.
     ''' </summary>
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         Dim TMX As Byte
-        If 不取消 = False Then
+        If 文件提取中 = False Then
             For TMX = 0 To 15
                 通讯超时时间(TMX) = 通讯超时时间生成()
             Next
