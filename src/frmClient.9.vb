@@ -502,6 +502,7 @@ Partial Public Class frmClient
 
         End If
 200:
+        TreeView2.EndUpdate()
         '展开所有子节点',提高用户使用体验
         For i As Integer = 0 To TreeView2.Nodes.Count - 1         '遍历每个树节点
             TreeView2.Nodes(i).ExpandAll()

@@ -74,6 +74,7 @@ Public Class JobTests
         F.ComboBox3.Text = "2"
         F.TreeView1.SelectedNode = F.TreeView1.Nodes(0).Nodes(1)
         Dim extension = F.TreeView2.Nodes(0).Nodes(1)
+        Assert.That(extension.IsVisible, "the summary is laid out and shown")
         Assert.That(extension.Nodes(0).Nodes(0).Text, [Is].EqualTo("扩展输入X：24点,X100-X127"))
         Assert.That(extension.Nodes(7).Nodes(0).Nodes(0).Text, [Is].EqualTo("地址范围：X100-X117"))
         Assert.That(extension.Nodes(7).Nodes(1).Nodes(0).Text, [Is].EqualTo("地址范围：X120-X127"))
