@@ -1,5 +1,3 @@
-Imports SocketClient
-
 ''' <summary>The host parameters: the module count (ComboBox3) and the CAN bus speed (ComboBox2).</summary>
 Public Class HostParameterTests
     Inherits FormTest

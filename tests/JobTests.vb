@@ -1,5 +1,3 @@
-Imports SocketClient
-
 ''' <summary>One test for each job of frmClient, driven through its controls and menus.</summary>
 Public Class JobTests
     Inherits FormTest

@@ -1,5 +1,3 @@
-Imports SocketClient
-
 ''' <summary>The rules the jobs rest on: checksums, padding, octal addresses and file reading.</summary>
 Public Class RuleTests
     Inherits FormTest

@@ -1,5 +1,3 @@
-Imports SocketClient
-
 Public Class StartTests
     Inherits FormTest
 

@@ -1,5 +1,3 @@
-Imports SocketClient
-
 ''' <summary>
 ''' Runs frmClient as My.Application does and answers every window it opens, so that no test waits
 ''' on a modal box.
@@ -32,6 +30,7 @@ Public Module Ui
             Sub()
                 For Each w As Form In Application.OpenForms
                     If w.Modal AndAlso w.Visible AndAlso done.Add(w) Then
+                        ' Mono's message box keeps its text in this field; other windows have none.
                         Dim message = w.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                         seen.Add(w.Text & "|" & If(message Is Nothing, "", message.GetValue(w)))
                         Dim reply = If(pending.Count > 0, pending.Dequeue(), DialogResult.Cancel)
@@ -55,11 +54,12 @@ Public Module Ui
         Return seen
     End Function
 
-    ''' <summary>A private member of the form, read or written by name.</summary>
+    ''' <summary>A private field of the form, read by name.</summary>
     Public Function Member(f As Object, name As String) As Object
         Return GetType(frmClient).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
     End Function
 
+    ''' <summary>A private method of the form, called by name.</summary>
     Public Function Invoke(f As Object, name As String, ParamArray args() As Object) As Object
         Return GetType(frmClient).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, args)
     End Function
