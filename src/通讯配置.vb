@@ -95,7 +95,6 @@ Public Class 通讯配置
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         frmClient.通讯参数写入(ComboBox1.Text, NumericUpDown1.Value, ComboBox2.Text, "")
-        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub
 End Class
