@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The About box: product name, version, copyright and company from My.Application.Info, and an
-''' OK button that closes it.
+''' OK button that closes it (its DialogResult ends the modal box).
 ''' </summary>
 Public Class AboutBox1
     Inherits System.Windows.Forms.Form
@@ -63,9 +63,5 @@ Public Class AboutBox1
         Me.LabelVersion.Text = "版本 " & My.Application.Info.Version.ToString
         Me.LabelCopyright.Text = My.Application.Info.Copyright
         Me.LabelCompanyName.Text = My.Application.Info.CompanyName
-    End Sub
-
-    Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
-        Me.Close()
     End Sub
 End Class

@@ -7,8 +7,7 @@ Public Class HostParameterTests
         F.ComboBox3.Text = "4"
         Assert.That(F.TreeView1.Nodes(1).Nodes.Count, [Is].EqualTo(4))
         F.ComboBox3.Text = "16"
-        Assert.That(F.TreeView1.Nodes(1).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text),
-                    [Is].EqualTo(Enumerable.Range(0, 16).Select(Function(n) "#" & n & " 未设置模块")))
+        Assert.That(Slots(), [Is].EqualTo(AllUnset))
     End Sub
 
     <Test>

@@ -58,7 +58,7 @@ Public Class JobTests
 
         Dim seen = OpenFile(file)
         Assert.That(seen(1), [Does].Contain("已提取设置参数文件"))
-        Assert.That(F.TreeView1.Nodes(1).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text), [Is].EqualTo({"#0 E4AD", "#1 E16X", "#2 未设置模块"}))
+        Assert.That(Slots(), [Is].EqualTo({"#0 E4AD", "#1 E16X", "#2 未设置模块"}))
         Assert.That(F.ComboBox3.Text, [Is].EqualTo("3"))
         Assert.That(F.ComboBox2.Text, [Is].EqualTo("500Kbs"))
         Assert.That(CType(Member(F, "扩展参数_AD死区"), String(,))(0, 0), [Is].EqualTo("7"))
@@ -96,8 +96,7 @@ Public Class JobTests
         Assert.That(CType(Member(F, "扩展参数_AD滤波"), String(,))(0, 0), [Is].EqualTo("22"))
 
         Answer(Sub() F.参数复位ToolStripMenuItem.PerformClick(), DialogResult.Yes)
-        Assert.That(F.TreeView1.Nodes(1).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text),
-                    [Is].EqualTo(Enumerable.Range(0, 16).Select(Function(n) "#" & n & " 未设置模块")))
+        Assert.That(Slots(), [Is].EqualTo(AllUnset))
         Assert.That(CType(Member(F, "扩展参数_AD滤波"), String(,))(0, 0), [Is].EqualTo(""))
     End Sub
 

@@ -117,6 +117,13 @@ Public MustInherit Class FormTest
         Return Answer(Sub() F.打开ToolStripMenuItem.PerformClick(), Sub(w As Form) Choose(w, file), DialogResult.OK)
     End Function
 
+    ''' <summary>The slot nodes' texts, and what 16 unset slots read.</summary>
+    Protected Function Slots() As String()
+        Return F.TreeView1.Nodes(1).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text).ToArray()
+    End Function
+
+    Protected Shared ReadOnly AllUnset As String() = Enumerable.Range(0, 16).Select(Function(n) "#" & n & " 未设置模块").ToArray()
+
     Protected Function Grid(column As Integer) As String()
         Dim values As New List(Of String)
         For Each row As DataGridViewRow In F.DataGridView1.Rows
