@@ -313,9 +313,9 @@ Partial Public Class frmClient
                         End If
                     Next i
                 End If
-                ' Only AD, WT and TEMP models have a D register slot, always slot 0. X/Y models
+                ' Only AD, DA, WT and TEMP models have a D register slot, always slot 0. X/Y models
                 ' leave 扩展参数_模块地址D untouched.
-                If InStr(1, 上次模块型号, "AD") <> 0 Then
+                If InStr(1, 上次模块型号, "AD") <> 0 Or InStr(1, 上次模块型号, "DA") <> 0 Then
                     扩展参数_模块地址D(模块站号, 0) = ""
                 ElseIf InStr(1, 上次模块型号, "WT") <> 0 Then
                     扩展参数_模块地址D(模块站号, 0) = ""

@@ -218,11 +218,11 @@ Partial Public Class frmClient
                         jj = 1 * 100 + DEC_to_OCT((QQ(ii) * 8))
                         ' This looks up the module node by its slot ii. It only lands on the right
                         ' node while every earlier slot added exactly one node under YY07.
-                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("地址范围：X" & jj & "-X" & jj + DEC_to_OCT((NN(ii) * 8 - 1)))
+                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("地址范围：X" & jj & "-X" & 1 * 100 + DEC_to_OCT(((QQ(ii) + NN(ii)) * 8 - 1)))
                     End If
                     If InStr(1, CC02, "Y") <> 0 Then
                         jj = 1 * 100 + DEC_to_OCT((WW(ii) * 8))
-                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("地址范围：Y" & jj & "-Y" & jj + DEC_to_OCT((MM(ii) * 8 - 1)))
+                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("地址范围：Y" & jj & "-Y" & 1 * 100 + DEC_to_OCT(((WW(ii) + MM(ii)) * 8 - 1)))
                     End If
 
                 ElseIf InStr(1, TreeView1.Nodes.Item(1).Nodes.Item(ii).Text, "AD") <> 0 Or InStr(1, TreeView1.Nodes.Item(1).Nodes.Item(ii).Text, "DA") <> 0 Then
@@ -339,7 +339,7 @@ Partial Public Class frmClient
                         TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("故障：M" & jj & "-M" & jj + 1)
                         YY05 = 1
                     ElseIf CC02 = "E4WT-CS" Then
-                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("数据寄存器：M" & jj & "-M" & jj + 3)
+                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("故障：M" & jj & "-M" & jj + 3)
                         YY05 = 3
                     End If
                     dd1 = 0

@@ -85,6 +85,14 @@ Public Class JobTests
         extension = F.TreeView2.Nodes(0).Nodes(1)
         Assert.That(extension.Nodes(8).Text, [Is].EqualTo("检测错误：1个"))
         Assert.That(extension.Nodes(8).Nodes(0).Text, [Does].Contain("1号模块数据寄存器D与其它模块重复"))
+
+        F.ComboBox3.Text = "5"
+        For Each slot In {0, 1, 2, 4}
+            Pick(slot, "E16X")
+        Next
+        Pick(3, "E08X")
+        F.TreeView1.SelectedNode = F.TreeView1.Nodes(0).Nodes(1)
+        Assert.That(F.TreeView2.Nodes(0).Nodes(1).Nodes(7).Nodes(4).Nodes(0).Text, [Is].EqualTo("地址范围：X170-X207"))
     End Sub
 
     <Test>
