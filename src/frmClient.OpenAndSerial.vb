@@ -99,16 +99,16 @@ Partial Public Class frmClient
         Dim SUMM$
         Dim DATALENS%
         Dim i As Byte
-        DATALENS = Len(REDD)
+        DATALENS = Len(发送数据)
         For i = 1 To DATALENS
             ' Payload bytes go at indices 1..n. STX is written at index 0 afterwards, and the loop
             ' leaves i = n + 1 for ETX.
-            outdata(i) = CByte("&H" & Hex(Asc(Mid(REDD, i, 1))))
+            outdata(i) = CByte("&H" & Hex(Asc(Mid(发送数据, i, 1))))
         Next
         outdata(i) = CByte("03")
         SerialPort1.DiscardInBuffer()
         ' The checksum covers indices 1..i, so it includes ETX but not STX. For a 9-character
-        ' REDD, i = 10, the checksum goes at 11 and 12, and 13 bytes are written.
+        ' 发送数据, i = 10, the checksum goes at 11 and 12, and 13 bytes are written.
         SUMM = fcscheck(outdata, i)
         outdata(i + 1) = CByte("&H" & Hex(Asc(Mid(SUMM, 1, 1))))
         outdata(i + 2) = CByte("&H" & Hex(Asc(Mid(SUMM, 2, 1))))
@@ -124,17 +124,17 @@ Partial Public Class frmClient
     End Sub
     Public Function fcscheck(ByVal outdata() As Byte, ByVal dd As Byte) As String
         Dim i As Byte
-        Dim ffg$
-        ffg = 0
+        Dim 校验和$
+        校验和 = 0
         For i = 1 To dd
-            ffg = ffg + outdata(i)
+            校验和 = 校验和 + outdata(i)
         Next
         ' Keeps the last two hex digits, so the sum is taken modulo 256. For example, a sum of
         ' 0x134 gives "34".
-        Return Strings.Right(Hex(ffg), 2)
+        Return Strings.Right(Hex(校验和), 2)
     End Function
     Dim 软件名$
-    Dim REDD$
+    Dim 发送数据$
     Public Sub Sp_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort1.DataReceived
         Dim n As Byte
         Dim DATA$
@@ -153,7 +153,7 @@ Partial Public Class frmClient
         End If
     End Sub
     Private Sub Sp_Receiving(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim CHEENSUMM, REML As String
+        Dim 字节数, REML As String
         ' Restarting Timer3 on every chunk makes it a reply-silence watchdog rather than a total
         ' deadline.
         Timer3.Enabled = False
@@ -265,18 +265,18 @@ Partial Public Class frmClient
                             End If
                             ' The length field counts bytes, not characters. For example, 120
                             ' characters give "3C" and 60 give "1E".
-                            CHEENSUMM = Hex(REML / 2)
+                            字节数 = Hex(REML / 2)
                             已发送次数 += 1
                             ' The frame is "FFE00", a two-digit frame counter, a two-digit byte
                             ' count, then the slice.
-                            REDD = "FFE00" + DATALEN(Hex(已发送次数), 2) + DATALEN(CHEENSUMM, 2) + Mid(下载数据, 已发送数据个数 + 1, REML)
+                            发送数据 = "FFE00" + DATALEN(Hex(已发送次数), 2) + DATALEN(字节数, 2) + Mid(下载数据, 已发送数据个数 + 1, REML)
                             已发送数据个数 = 已发送数据个数 + 120
                             COM数据发送()
                         Else
                             发送完成 = True
                             ' The closing frame is sent only once 再接收一次完成 is set. The ACK that
                             ' follows it reports completion.
-                            REDD = "FFE00FEEF"
+                            发送数据 = "FFE00FEEF"
                             COM数据发送()
                         End If
                     End If

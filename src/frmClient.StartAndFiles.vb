@@ -30,7 +30,7 @@ Partial Public Class frmClient
     ''' value FFFF and reflected polynomial A001 (the Modbus CRC), so "313233343536373839" gives
     ''' 4B37, returned as "374B".
     ''' </summary>
-    Public Function CRC_CCITT(ByVal data As String) As String '求CRC的函数
+    Public Function CRC_MODBUS(ByVal data As String) As String '求CRC的函数
         Dim Crch As Byte
         Dim Crcl As Byte
         Dim Crc As String
@@ -94,7 +94,7 @@ Partial Public Class frmClient
         End If
 
         ' The low byte comes first, then the high byte, each padded to two hex digits.
-        CRC_CCITT = Crc & Crc1
+        CRC_MODBUS = Crc & Crc1
     End Function
     ''' <summary>
     ''' The last 8 bytes of the tool's own executable must equal a key derived from the CRC32 of the
@@ -148,7 +148,7 @@ Partial Public Class frmClient
         End If
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmClient_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim smC As Integer
         Dim tmpidx As Integer
         Dim TMN As String
@@ -418,7 +418,7 @@ Partial Public Class frmClient
     ''' F the dead zone, and G the address (2 entries per slot). A lines cover only the configured
     ''' slots; the others always cover 16 slots.
     ''' </summary>
-    Private Sub 保存参数(ByVal MAME As String) '保存参数
+    Private Sub 保存参数(ByVal 文件路径 As String) '保存参数
         Dim TMSTK As String
         Dim TMS As String
         Dim TMN As String
@@ -466,18 +466,18 @@ Partial Public Class frmClient
         Next
 
         ' Output mode replaces any existing file.
-        FileOpen(1, MAME, OpenMode.Output)  '保存设置文件
+        FileOpen(1, 文件路径, OpenMode.Output)  '保存设置文件
 
         PrintLine(1, TMSTK)
 
         FileClose(1)
 
         ' With no backslash this gives 0, so the whole path becomes the file name.
-        TMN = InStrRev(MAME, "\", Len(MAME))
-        设置文件名 = Mid(MAME, TMN + 1, Len(MAME) - TMN)
+        TMN = InStrRev(文件路径, "\", Len(文件路径))
+        设置文件名 = Mid(文件路径, TMN + 1, Len(文件路径) - TMN)
         Me.Text = 软件名 & " File Name:" & 设置文件名
         MsgBox("设置参数文件已保存，谢谢使用！" & vbCrLf & "保存文件名：" & 设置文件名, MsgBoxStyle.Information, "保存设置")
-        参数文件路径 = MAME
+        参数文件路径 = 文件路径
         软件参数保存()
     End Sub
 

@@ -202,7 +202,7 @@ Partial Public Class frmClient
                         ' The expected echo is the fixed header followed by the first 120
                         ' characters of the download string. Mid returns the whole string when it
                         ' is shorter, and an empty download string leaves only the header.
-                        REDD = "FFE00003C" & Mid(下载数据, 1, 120)
+                        发送数据 = "FFE00003C" & Mid(下载数据, 1, 120)
                         ' Two characters make one byte, so 240 characters give 120. The division
                         ' yields a Double, which is rounded into the Integer.
                         B = (Len(下载数据) / 2)

@@ -17,7 +17,7 @@ Partial Public Class frmClient
         Dim kk2 As Byte                             'Y基地址累计
         ' Reset before each module's range check, so one module's clash does not mark the next.
         Dim dd1 As Byte                             '0没有冲突，1，模块寄存器冲突
-        Dim GBHBH As Byte                           '检测错误个数
+        Dim 错误个数 As Byte                            '检测错误个数
         Dim X() As String                           '检测错误信息
         Dim QQ() As Byte                            '扩展模块占用空间中,X基地址
         Dim WW() As Byte                            '扩展模块占用空间中,Y基地址
@@ -47,9 +47,9 @@ Partial Public Class frmClient
         ReDim MM(15)                                '每个模块Y占用数量
         CC01 = ""
         TT01 = ""
-        GBHBH = 0
+        错误个数 = 0
         dd1 = 0         '0没有冲突，1，模块数据寄存器冲突
-        ' Room for 32 error lines. GBHBH indexes it and is also the error count.
+        ' Room for 32 error lines. 错误个数 indexes it.
         ReDim X(31)
         YY07 = 0
 
@@ -160,7 +160,7 @@ Partial Public Class frmClient
                 End If
             Else
                 MsgBox("请配置好各模块参数再查看", MsgBoxStyle.Critical + MsgBoxStyle.Question + vbDefaultButton2, "参数出错")
-                ' This jumps past every check and the download. GBHBH is still 0 here, so the
+                ' This jumps past every check and the download. 错误个数 is still 0 here, so the
                 ' final error box is not shown on top of this one, but the partial tree is still
                 ' expanded.
                 GoTo 200
@@ -175,15 +175,15 @@ Partial Public Class frmClient
             ' jj holds the address digits as shown, so the limit 337 + 40 = 377 is compared
             ' against those digits, matching the X377 text in the message.
             If jj > 337 + 40 Then
-                X(GBHBH) = "、扩展X的范围超出了X377：X" & jj
-                GBHBH += 1
+                X(错误个数) = "、扩展X的范围超出了X377：X" & jj
+                错误个数 += 1
             End If
             TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(0).Nodes.Add("扩展输入X：" & jj1 & "点,X100-X" & jj)
             '总扩展后Y
             jj = 1 * 100 + DEC_to_OCT((kk - 1))
             If jj > 337 + 40 Then
-                X(GBHBH) = "、扩展Y的范围超出了Y377：Y" & jj
-                GBHBH += 1
+                X(错误个数) = "、扩展Y的范围超出了Y377：Y" & jj
+                错误个数 += 1
             End If
             TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(0).Nodes.Add("扩展输入Y：" & kk & "点,Y100-Y" & jj)
         Else
@@ -264,8 +264,8 @@ Partial Public Class frmClient
                         CC01 = CC01 & "D" & DATALEN((jj + ii1), 4) & " "
                     Next ii1
                     If dd1 = 1 Then
-                        X(GBHBH) = "、" & ii & "号模块数据寄存器D与其它模块重复；"
-                        GBHBH += 1
+                        X(错误个数) = "、" & ii & "号模块数据寄存器D与其它模块重复；"
+                        错误个数 += 1
                     End If
                 ElseIf InStr(1, TreeView1.Nodes.Item(1).Nodes.Item(ii).Text, "WT-H") <> 0 Then
                     TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Add("扩展" & ii & "号类型：" & CC02)
@@ -285,8 +285,8 @@ Partial Public Class frmClient
                         CC01 = CC01 & "D" & DATALEN((jj + ii1), 4) & " "
                     Next ii1
                     If dd1 = 1 Then
-                        X(GBHBH) = "、" & ii & "号模块数据寄存器D与其它模块重复；"
-                        GBHBH += 1
+                        X(错误个数) = "、" & ii & "号模块数据寄存器D与其它模块重复；"
+                        错误个数 += 1
                     End If
 
                     '扩展点设置   名称2  打印
@@ -305,8 +305,8 @@ Partial Public Class frmClient
                         TT01 = TT01 & "M" & DATALEN((jj + ii1), 4) & " "
                     Next ii1
                     If dd1 = 1 Then
-                        X(GBHBH) = "、" & ii & "号模块故障继电器与其它模块重复；"
-                        GBHBH += 1
+                        X(错误个数) = "、" & ii & "号模块故障继电器与其它模块重复；"
+                        错误个数 += 1
                     End If
 
                 ElseIf InStr(1, TreeView1.Nodes.Item(1).Nodes.Item(ii).Text, "WT-CS") <> 0 Then
@@ -328,8 +328,8 @@ Partial Public Class frmClient
                         CC01 = CC01 & "D" & DATALEN((jj + ii1), 4) & " "
                     Next ii1
                     If dd1 = 1 Then
-                        X(GBHBH) = "、" & ii & "号模块数据寄存器D与其它模块重复；"
-                        GBHBH += 1
+                        X(错误个数) = "、" & ii & "号模块数据寄存器D与其它模块重复；"
+                        错误个数 += 1
                     End If
 
 
@@ -348,8 +348,8 @@ Partial Public Class frmClient
                         TT01 = TT01 & "M" & DATALEN((jj + ii1), 4) & " "
                     Next ii1
                     If dd1 = 1 Then
-                        X(GBHBH) = "、" & ii & "号模块故障继电器与其它模块重复；"
-                        GBHBH += 1
+                        X(错误个数) = "、" & ii & "号模块故障继电器与其它模块重复；"
+                        错误个数 += 1
                     End If
 
                 ElseIf InStr(1, TreeView1.Nodes.Item(1).Nodes.Item(ii).Text, "TEMP") <> 0 Then
@@ -388,8 +388,8 @@ Partial Public Class frmClient
                         CC01 = CC01 & "D" & DATALEN((jj + ii1), 4) & " "
                     Next ii1
                     If dd1 = 1 Then
-                        X(GBHBH) = "、" & ii & "号模块数据寄存器D与其它模块重复；"
-                        GBHBH += 1
+                        X(错误个数) = "、" & ii & "号模块数据寄存器D与其它模块重复；"
+                        错误个数 += 1
                     End If
 
 
@@ -426,8 +426,8 @@ Partial Public Class frmClient
                         TT01 = TT01 & "M" & DATALEN((jj + ii1), 4) & " "
                     Next ii1
                     If dd1 = 1 Then
-                        X(GBHBH) = "、" & ii & "号模块故障继电器与其它模块重复；"
-                        GBHBH += 1
+                        X(错误个数) = "、" & ii & "号模块故障继电器与其它模块重复；"
+                        错误个数 += 1
                     End If
                 End If
                 '通讯超时
@@ -443,41 +443,41 @@ Partial Public Class frmClient
         ' This compares against the combo text as a number. Any unset slot already left the method
         ' through the jump at 145.
         If YY03 <> ComboBox3.Text Then
-            X(GBHBH) = "、扩展模块功能没有设置完成；"
-            GBHBH += 1
+            X(错误个数) = "、扩展模块功能没有设置完成；"
+            错误个数 += 1
         End If
 
         ' Each licensed limit check adds its own line, so one configuration can report several
         ' limits at once.
         If YY04 > RY_IOSUM Then
-            X(GBHBH) = "、超出已开启的IO扩展总数：最大" & RY_IOSUM & "个；"
-            GBHBH = GBHBH + 1
+            X(错误个数) = "、超出已开启的IO扩展总数：最大" & RY_IOSUM & "个；"
+            错误个数 = 错误个数 + 1
         End If
         If YY02 > RY_ADDASUM Then
-            X(GBHBH) = "、超出已开启的模拟量扩展总数：最大" & RY_ADDASUM & "个；"
-            GBHBH = GBHBH + 1
+            X(错误个数) = "、超出已开启的模拟量扩展总数：最大" & RY_ADDASUM & "个；"
+            错误个数 = 错误个数 + 1
         End If
         If WT_HWCNT > RY_WT_HSUM Then
-            X(GBHBH) = "、超出已开启的称重WT-H总数：最大" & RY_WT_HSUM & "个；"
-            GBHBH = GBHBH + 1
+            X(错误个数) = "、超出已开启的称重WT-H总数：最大" & RY_WT_HSUM & "个；"
+            错误个数 = 错误个数 + 1
         End If
         If WT_CSWCNT > RY_WT_CSSUM Then
-            X(GBHBH) = "、超出已开启的称重WT-CS总数：最大" & RY_WT_CSSUM & "个；"
-            GBHBH = GBHBH + 1
+            X(错误个数) = "、超出已开启的称重WT-CS总数：最大" & RY_WT_CSSUM & "个；"
+            错误个数 = 错误个数 + 1
         End If
         If TEMP_PTWCNT > RY_TEMP_PTSUM Then
-            X(GBHBH) = "、超出已开启的温度TEMP-PT总数：最大" & RY_TEMP_PTSUM & "个；"
-            GBHBH = GBHBH + 1
+            X(错误个数) = "、超出已开启的温度TEMP-PT总数：最大" & RY_TEMP_PTSUM & "个；"
+            错误个数 = 错误个数 + 1
         End If
         If TEMP_TCWCNT > RY_TEMP_TCSUM Then
-            X(GBHBH) = "、超出已开启的温度TEMP-TC总数：最大" & RY_TEMP_TCSUM & "个；"
-            GBHBH = GBHBH + 1
+            X(错误个数) = "、超出已开启的温度TEMP-TC总数：最大" & RY_TEMP_TCSUM & "个；"
+            错误个数 = 错误个数 + 1
         End If
         If TEMP_NTWCNT > RY_TEMP_NTSUM Then
-            X(GBHBH) = "、超出已开启的温度TEMP-NT总数：最大" & RY_TEMP_NTSUM & "个；"
-            GBHBH = GBHBH + 1
+            X(错误个数) = "、超出已开启的温度TEMP-NT总数：最大" & RY_TEMP_NTSUM & "个；"
+            错误个数 = 错误个数 + 1
         End If
-        If GBHBH <> 0 Then
+        If 错误个数 <> 0 Then
             GroupBox3.Text = "信息"
             GroupBox3.Visible = True
             GroupBox2.Visible = False
@@ -487,8 +487,8 @@ Partial Public Class frmClient
             ' 8 is the index of the "检测错误" node added on the next line, one past the "扩展个数" node.
             ' Error lines must go under it, not under the module list.
             YY07 = YY07 + 1
-            TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Add("检测错误：" & GBHBH & "个")
-            For ii = 0 To GBHBH - 1
+            TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Add("检测错误：" & 错误个数 & "个")
+            For ii = 0 To 错误个数 - 1
                 TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Add(ii + 1 & X(ii))
             Next ii
         Else
@@ -508,7 +508,7 @@ Partial Public Class frmClient
             TreeView2.Nodes(i).ExpandAll()
         Next
 
-        If GBHBH <> 0 Then
+        If 错误个数 <> 0 Then
             MsgBox("有出错的参数项，请改正！", MsgBoxStyle.Critical + MsgBoxStyle.Question + vbDefaultButton2, "参数出错")
         End If
     End Sub
