@@ -103,16 +103,16 @@ Partial Public Class frmClient
         For i = 1 To DATALENS
             ' Payload bytes go at indices 1..n. STX is written at index 0 afterwards, and the loop
             ' leaves i = n + 1 for ETX.
-            outdata(i) = CByte("&H" & Hex(Asc(Mid(发送数据, i, 1))))
+            outdata(i) = Asc(Mid(发送数据, i, 1))
         Next
-        outdata(i) = CByte("03")
+        outdata(i) = &H3
         SerialPort1.DiscardInBuffer()
         ' The checksum covers indices 1..i, so it includes ETX but not STX. For a 9-character
         ' 发送数据, i = 10, the checksum goes at 11 and 12, and 13 bytes are written.
         SUMM = fcscheck(outdata, i)
-        outdata(i + 1) = CByte("&H" & Hex(Asc(Mid(SUMM, 1, 1))))
-        outdata(i + 2) = CByte("&H" & Hex(Asc(Mid(SUMM, 2, 1))))
-        outdata(0) = CByte("02")
+        outdata(i + 1) = Asc(Mid(SUMM, 1, 1))
+        outdata(i + 2) = Asc(Mid(SUMM, 2, 1))
+        outdata(0) = &H2
         Indata = ""
         Try
             Timer3.Enabled = True
@@ -170,51 +170,50 @@ Partial Public Class frmClient
                     If 设置通讯波特率 = 19200 Then
                         波特率切换中 = True
                         Indata = ""
-                        outdata(0) = CByte("&H2")
-                        outdata(1) = CByte("&H41")
-                        outdata(2) = CByte("&H31")
-                        outdata(3) = CByte("&H3")
-                        outdata(4) = CByte("&H37")
-                        outdata(5) = CByte("&H35")
+                        outdata(0) = &H2
+                        outdata(1) = &H41
+                        outdata(2) = &H31
+                        outdata(3) = &H3
+                        outdata(4) = &H37
+                        outdata(5) = &H35
                         上一次发送个数 = 6
                         SerialPort1.Write(outdata, 0, 6)
                     ElseIf 设置通讯波特率 = 38400 Then
                         波特率切换中 = True
                         Indata = ""
-                        outdata(0) = CByte("&H2")
-                        outdata(1) = CByte("&H41")
-                        outdata(2) = CByte("&H32")
-                        outdata(3) = CByte("&H3")
-                        outdata(4) = CByte("&H37")
-                        outdata(5) = CByte("&H36")
+                        outdata(0) = &H2
+                        outdata(1) = &H41
+                        outdata(2) = &H32
+                        outdata(3) = &H3
+                        outdata(4) = &H37
+                        outdata(5) = &H36
                         上一次发送个数 = 6
                         SerialPort1.Write(outdata, 0, 6)
                     ElseIf 设置通讯波特率 = 57600 Then
                         波特率切换中 = True
                         Indata = ""
-                        outdata(0) = CByte("&H2")
-                        outdata(1) = CByte("&H41")
-                        outdata(2) = CByte("&H33")
-                        outdata(3) = CByte("&H3")
-                        outdata(4) = CByte("&H37")
-                        outdata(5) = CByte("&H37")
+                        outdata(0) = &H2
+                        outdata(1) = &H41
+                        outdata(2) = &H33
+                        outdata(3) = &H3
+                        outdata(4) = &H37
+                        outdata(5) = &H37
                         上一次发送个数 = 6
                         SerialPort1.Write(outdata, 0, 6)
                     ElseIf 设置通讯波特率 = 115200 Then
                         波特率切换中 = True
                         Indata = ""
-                        outdata(0) = CByte("&H2")
-                        outdata(1) = CByte("&H41")
-                        outdata(2) = CByte("&H35")
-                        outdata(3) = CByte("&H3")
-                        outdata(4) = CByte("&H37")
-                        outdata(5) = CByte("&H39")
+                        outdata(0) = &H2
+                        outdata(1) = &H41
+                        outdata(2) = &H35
+                        outdata(3) = &H3
+                        outdata(4) = &H37
+                        outdata(5) = &H39
                         上一次发送个数 = 6
                         SerialPort1.Write(outdata, 0, 6)
                     End If
                 Else
-                    If 波特率切换中 Then
-                    Else
+                    If Not 波特率切换中 Then
                         Timer3.Enabled = False
                         通讯测试 = False
                         COM数据发送()
@@ -228,7 +227,7 @@ Partial Public Class frmClient
                 If 通讯测试次数 < 10 Then
                     Indata = ""
                     Timer3.Enabled = True
-                    outdata(0) = CByte("&H5")
+                    outdata(0) = &H5
                     上一次发送个数 = 1
                     SerialPort1.Write(outdata, 0, 1)
                 Else
@@ -300,7 +299,7 @@ Partial Public Class frmClient
         LENDATA = Len(DDD2) / 2
         For i = 1 To LENDATA
             DDD = DDD + ("&h" & Mid(DDD2, i * 2 - 1, 2))
-            DDD = DDD And "&hFFFF"
+            DDD = DDD And &HFFFF
         Next
         ' Adds 3 for the ETX byte that the sum above excluded.
         DDD = DDD + 3
@@ -365,13 +364,13 @@ Partial Public Class frmClient
                 SerialPort1.Open()
                 波特率切换中 = False
                 Indata = ""
-                outdata(0) = CByte("&H5")
+                outdata(0) = &H5
                 SerialPort1.Write(outdata, 0, 1)
             Else
                 通讯测试次数 += 1
                 If 通讯测试次数 < 10 Then
                     Indata = ""
-                    outdata(0) = CByte("&H5")
+                    outdata(0) = &H5
                     SerialPort1.Write(outdata, 0, 1)
                 Else
                     ' After 10 failed probes the link falls back to 9600 and the probe continues
@@ -475,8 +474,7 @@ err:
             GroupBox4.Visible = True
             TreeView2.Visible = False
         Else
-            If TreeView1.SelectedNode.Text = "扩展参数配置" Then
-            Else
+            If TreeView1.SelectedNode.Text <> "扩展参数配置" Then
                 ' A space at character 3 marks a single-digit station, e.g. "#5 name". Otherwise
                 ' the station has two digits, e.g. "#12 name".
                 If Mid(TreeView1.SelectedNode.Text, 3, 1) = " " Then

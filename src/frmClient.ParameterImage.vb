@@ -8,15 +8,11 @@ Partial Public Class frmClient
     ''' zero from the ReDim.
     ''' </summary>
     Private Sub 参数写入ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 参数写入ToolStripMenuItem.Click
-        Dim X, I, J, i1 As Integer
+        Dim X, I As Integer
         Dim StrA, StrB As String
-        Dim Jaddruse As Byte
         Dim tempLng As ULong
         Dim CH_add, yx_add As Byte
         Dim 拓展参数(,) As Byte
-        Dim tempstring(15) As Byte
-
-        Jaddruse = 0
 
         tempLng = 0
         通讯超时次数 = 0 '清零通讯超时次数
@@ -33,8 +29,6 @@ Partial Public Class frmClient
         For I = 0 To ComboBox3.Text - 1
             ' A node whose text contains "未设置" gets no row data, not even the timeout in column 6.
             If InStr(1, TreeView1.Nodes(1).Nodes(I).Text, "未设置") = 0 Then
-
-                Jaddruse = Jaddruse + 1
 
                 ' This test runs before the AD/DA, WT and TEMP tests, so any text containing X or
                 ' Y takes the digital path.

@@ -53,7 +53,7 @@ Partial Public Class frmClient
 
         i = 0
         Do While i <= CYCLCNT
-            Crch = Crch Xor (CDbl("&H" & Mid(data, 1 + i * 2, 2)) - 0)
+            Crch = Crch Xor CDbl("&H" & Mid(data, 1 + i * 2, 2))
             cnt_1 = 0
             Do
                 temp1h = Crcl
@@ -393,7 +393,6 @@ Partial Public Class frmClient
         If MsgBox("确定关闭本软件吗？", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2, "关闭") = MsgBoxResult.Yes Then
             Dispose()
             Application.Exit()
-        Else
         End If
     End Sub
 

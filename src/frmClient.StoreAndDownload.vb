@@ -19,8 +19,7 @@ Partial Public Class frmClient
     Private Sub Button4_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         ' Needs at least two rows; cell 1 of rows 0 and 1 is replaced with a fresh text box cell.
         For k As Byte = 0 To 1
-            Dim Col As New DataGridViewTextBoxCell
-            DataGridView1.Rows(k).Cells(1) = Col
+            DataGridView1.Rows(k).Cells(1) = New DataGridViewTextBoxCell
         Next
     End Sub
 
@@ -141,8 +140,6 @@ Partial Public Class frmClient
             扩展参数_AD滤波(模块站号, 7) = DataGridView1.Rows(7).Cells(1).Value
             扩展参数_模块地址D(模块站号, 0) = DataGridView1.Rows(8).Cells(1).Value
             扩展参数_模块地址D(模块站号, 1) = DataGridView1.Rows(9).Cells(1).Value
-        ElseIf ComboBox1.Text = "" Then
-
         End If
 
         ' The last grid row always holds the timeout, after the module rows. A value outside 0 to
@@ -184,12 +181,9 @@ Partial Public Class frmClient
                 End If
                 Randomize()
                 If SerialPort1.IsOpen Then
-                    Dim B As Integer
                     ' The upper bound is 512, so the buffer holds 513 bytes, all zero.
                     ReDim outdata(512)
-                    ' The string goes through Visual Basic conversion, which reads the &H prefix
-                    ' as hexadecimal, so the byte stored is 5.
-                    outdata(0) = "&H5"
+                    outdata(0) = &H5
 
                     Try
                         通讯测试 = True
@@ -199,13 +193,10 @@ Partial Public Class frmClient
                         上一次发送个数 = 1
                         接收类型 = "参数下载"
                         正在通讯中 = True
-                        ' The expected echo is the fixed header followed by the first 120
+                        ' The first frame is the fixed header followed by the first 120
                         ' characters of the download string. Mid returns the whole string when it
                         ' is shorter, and an empty download string leaves only the header.
                         发送数据 = "FFE00003C" & Mid(下载数据, 1, 120)
-                        ' Two characters make one byte, so 240 characters give 120. The division
-                        ' yields a Double, which is rounded into the Integer.
-                        B = (Len(下载数据) / 2)
                         ' An exact multiple of 120 characters, such as 240, is two blocks and
                         ' gives a maximum of 4. A trailing partial block gets an extra step.
                         If (Len(下载数据) Mod 120) <> 0 Then

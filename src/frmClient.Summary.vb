@@ -171,7 +171,7 @@ Partial Public Class frmClient
             '总扩展后X
             TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Add("IO扩展个数：" & YY04 & "个，最大配置：" & RY_IOSUM & "个")
             ' jj1 - 1 is the offset of the last extension input. The range is shown from X100 on.
-            jj = 1 * 100 + DEC_to_OCT((jj1 - 1))
+            jj = 100 + DEC_to_OCT(jj1 - 1)
             ' jj holds the address digits as shown, so the limit 337 + 40 = 377 is compared
             ' against those digits, matching the X377 text in the message.
             If jj > 337 + 40 Then
@@ -180,7 +180,7 @@ Partial Public Class frmClient
             End If
             TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(0).Nodes.Add("扩展输入X：" & jj1 & "点,X100-X" & jj)
             '总扩展后Y
-            jj = 1 * 100 + DEC_to_OCT((kk - 1))
+            jj = 100 + DEC_to_OCT(kk - 1)
             If jj > 337 + 40 Then
                 X(错误个数) = "、扩展Y的范围超出了Y377：Y" & jj
                 错误个数 += 1
@@ -215,14 +215,14 @@ Partial Public Class frmClient
                     TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Add("扩展" & ii & "号类型：" & CC02)
 
                     If InStr(1, CC02, "X") <> 0 Then
-                        jj = 1 * 100 + DEC_to_OCT((QQ(ii) * 8))
+                        jj = 100 + DEC_to_OCT(QQ(ii) * 8)
                         ' This looks up the module node by its slot ii. It only lands on the right
                         ' node while every earlier slot added exactly one node under YY07.
-                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("地址范围：X" & jj & "-X" & 1 * 100 + DEC_to_OCT(((QQ(ii) + NN(ii)) * 8 - 1)))
+                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("地址范围：X" & jj & "-X" & 100 + DEC_to_OCT((QQ(ii) + NN(ii)) * 8 - 1))
                     End If
                     If InStr(1, CC02, "Y") <> 0 Then
-                        jj = 1 * 100 + DEC_to_OCT((WW(ii) * 8))
-                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("地址范围：Y" & jj & "-Y" & 1 * 100 + DEC_to_OCT(((WW(ii) + MM(ii)) * 8 - 1)))
+                        jj = 100 + DEC_to_OCT(WW(ii) * 8)
+                        TreeView2.Nodes.Item(0).Nodes.Item(TR0).Nodes.Item(YY07).Nodes.Item(ii).Nodes.Add("地址范围：Y" & jj & "-Y" & 100 + DEC_to_OCT((WW(ii) + MM(ii)) * 8 - 1))
                     End If
 
                 ElseIf InStr(1, TreeView1.Nodes.Item(1).Nodes.Item(ii).Text, "AD") <> 0 Or InStr(1, TreeView1.Nodes.Item(1).Nodes.Item(ii).Text, "DA") <> 0 Then
@@ -441,7 +441,7 @@ Partial Public Class frmClient
             End If
         Next ii
         ' This compares against the combo text as a number. Any unset slot already left the method
-        ' through the jump at 145.
+        ' through the GoTo 200 above.
         If YY03 <> ComboBox3.Text Then
             X(错误个数) = "、扩展模块功能没有设置完成；"
             错误个数 += 1
