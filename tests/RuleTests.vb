@@ -1,4 +1,4 @@
-''' <summary>The rules the jobs rest on: checksums, padding, octal addresses and file reading.</summary>
+''' <summary>The rules the form's work rests on: checksums, padding, octal addresses and file reading.</summary>
 Public Class RuleTests
     Inherits FormTest
 

@@ -1,5 +1,5 @@
-''' <summary>One test for each job of frmClient, driven through its controls and menus.</summary>
-Public Class JobTests
+''' <summary>One test for each thing frmClient does, driven through its controls and menus.</summary>
+Public Class FeatureTests
     Inherits FormTest
 
     <Test>
